@@ -6,7 +6,6 @@ Module Program
     Friend Sub Main(args As String())
         ' To customize application configuration such as set high DPI settings or default font,
         ' see https://aka.ms/applicationconfiguration.
-        Application.SetHighDpiMode(HighDpiMode.SystemAware)
         Application.EnableVisualStyles()
         ' Must run before any control is created.
         Application.SetCompatibleTextRenderingDefault(False)

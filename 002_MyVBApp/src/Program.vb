@@ -2,7 +2,6 @@ Module Program
     <STAThread()>
     Friend Sub Main(args As String())
         ' These settings must be applied before Application.Run creates the first form.
-        Application.SetHighDpiMode(HighDpiMode.SystemAware)
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
         Application.Run(New Form1())
