@@ -40,7 +40,23 @@ Public Class FormTests
         Assert.Contains(part, TextOf(f, name))
     End Sub
 
+    ' A server's thread stops listening only after its last line is shown, so each test waits
+    ' until the port is free again.
+    Private Shared Function FreePort() As TcpListener
+        Dim listener As New TcpListener(IPAddress.Loopback, 15001)
+        Dim limit = DateTime.Now.AddSeconds(10)
+        Do
+            Try
+                listener.Start()
+                Return listener
+            Catch ex As SocketException When DateTime.Now < limit
+                Thread.Sleep(50)
+            End Try
+        Loop
+    End Function
+
     Private Shared Function StartServer() As Server.Form1
+        FreePort().Stop()
         Dim server = Run(Of Server.Form1)()
         WaitFor(server, "TextBox1", "Server is listening on port 15001")
         WaitFor(server, "TextBox1", "Waiting for incoming connections..")
@@ -85,8 +101,7 @@ Public Class FormTests
 
     <Fact>
     Public Sub ClientSendsNothingForBlankText()
-        Dim listener As New TcpListener(IPAddress.Loopback, 15001)
-        listener.Start()
+        Dim listener = FreePort()
         Try
             Dim client = Run(Of MyVBApp.Form1)()
             ' BeginInvoke, so that a client stuck waiting for a reply fails the test instead of hanging it.
