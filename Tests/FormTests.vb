@@ -95,6 +95,13 @@ Public Class FormTests
         Assert.Equal("Connecting....." & vbNewLine & "Connected to server" & vbNewLine & "Data send..." &
                      vbNewLine & "SERVER: I have received data", TextOf(client, "TextBox1"))
         WaitFor(server, "TextBox1", "CLIENT: hi server")
+
+        ' The server serves one exchange, so a second click is refused, and the client says so.
+        FreePort().Stop()
+        Dim before = TextOf(client, "TextBox1")
+        client.Invoke(Sub() CType(Box(client, "Button1"), Button).PerformClick())
+        Assert.Equal("Connecting....." & vbNewLine & New SocketException(SocketError.ConnectionRefused).Message,
+                     TextOf(client, "TextBox1").Substring(before.Length))
         client.Invoke(Sub() client.Close())
         server.Invoke(Sub() server.Close())
     End Sub

@@ -24,29 +24,34 @@ Public Class Form1
 
         TextBox1.Text = TextBox1.Text & "Connecting....."
 
-        clientSocket.Connect("127.0.0.1", 15001)
+        Try
+            clientSocket.Connect("127.0.0.1", 15001)
 
-        TextBox1.Text = TextBox1.Text & vbNewLine & "Connected to server"
+            TextBox1.Text = TextBox1.Text & vbNewLine & "Connected to server"
 
-        networkStream = clientSocket.GetStream()
+            networkStream = clientSocket.GetStream()
 
-        ' ASCII turns every character outside 0-127 into "?" before sending.
-        sendBytes = asen.GetBytes((ReqMessage))
-        networkStream.Write(sendBytes, 0, sendBytes.Length)
-        TextBox1.Text = TextBox1.Text & vbNewLine & "Data send..."
+            ' ASCII turns every character outside 0-127 into "?" before sending.
+            sendBytes = asen.GetBytes((ReqMessage))
+            networkStream.Write(sendBytes, 0, sendBytes.Length)
+            TextBox1.Text = TextBox1.Text & vbNewLine & "Data send..."
 
-        ' Reads at most 100 of the 257 buffer bytes in one call, so a longer reply shows only its
-        ' first part.
-        i = networkStream.Read(bytesFrom, 0, 100)
+            ' Reads at most 100 of the 257 buffer bytes in one call, so a longer reply shows only its
+            ' first part.
+            i = networkStream.Read(bytesFrom, 0, 100)
 
-        dataReceived = ""
-        For j As Integer = 0 To CInt(i) - 1
-            dataReceived = dataReceived & Convert.ToChar(bytesFrom(j))
-        Next
+            dataReceived = ""
+            For j As Integer = 0 To CInt(i) - 1
+                dataReceived = dataReceived & Convert.ToChar(bytesFrom(j))
+            Next
 
-        TextBox1.Text = TextBox1.Text & vbNewLine & "SERVER: " & dataReceived
+            TextBox1.Text = TextBox1.Text & vbNewLine & "SERVER: " & dataReceived
 
-        clientSocket.Close()
+        Catch ex As SocketException
+            TextBox1.Text = TextBox1.Text & vbNewLine & ex.Message
+        Finally
+            clientSocket.Close()
+        End Try
 
 
         Console.WriteLine()
