@@ -83,6 +83,13 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub ServerClosedBeforeAClientFreesThePort()
+        Dim server = StartServer()
+        server.Invoke(Sub() server.Close())
+        FreePort().Stop()
+    End Sub
+
+    <Fact>
     Public Sub ClientMessageReachesServer()
         Dim server = StartServer()
         Dim client = Run(Of MyVBApp.Form1)()
