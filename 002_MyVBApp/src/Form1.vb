@@ -12,8 +12,7 @@ Public Class Form1
 
         Dim clientSocket As New TcpClient()
         Dim networkStream As NetworkStream
-        Dim serverResponse As String
-        Dim sendBytes As [Byte]()
+        Dim sendBytes As Byte()
         Dim bytesFrom(256) As Byte
         Dim dataReceived As String
         Dim asen As New ASCIIEncoding()
@@ -32,7 +31,7 @@ Public Class Form1
             networkStream = clientSocket.GetStream()
 
             ' ASCII turns every character outside 0-127 into "?" before sending.
-            sendBytes = asen.GetBytes((ReqMessage))
+            sendBytes = asen.GetBytes(ReqMessage)
             networkStream.Write(sendBytes, 0, sendBytes.Length)
             TextBox1.Text = TextBox1.Text & vbNewLine & "Data send..."
 
@@ -41,7 +40,7 @@ Public Class Form1
             i = networkStream.Read(bytesFrom, 0, 100)
 
             dataReceived = ""
-            For j As Integer = 0 To CInt(i) - 1
+            For j As Integer = 0 To i - 1
                 dataReceived = dataReceived & Convert.ToChar(bytesFrom(j))
             Next
 
