@@ -9,13 +9,13 @@ Public Class Form1
 
 
     Delegate Sub SetTextBoxCallback(ByVal ControlName As String, ByVal Text As String) 'Delegate message for the threading, to avoid shared resource
-    sub toServerSide
+    Sub toServerSide
         Dim strReceive As String = ""
         Dim host As String = "127.0.0.1"
         Dim port As Integer = 15001
         Dim bytesReceived As Integer = 0
         Dim receiveBytes(256) As Byte
-        Dim sendBytes(256) As Byte
+        Dim sendBytes As Byte()
         Dim ipAddress As IPAddress = IPAddress.Parse(host)
         listener = New TcpListener(ipAddress, port)
         listener.Start()
@@ -52,7 +52,7 @@ Public Class Form1
             listener.Stop()
         End Try
 
-    End sub
+    End Sub
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ServerSide = New Thread(AddressOf toServerSide) 'Using threads, to avoid thread cross operation
